@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Web
 
-Partial Class UserLanguagelist
+Partial Public Class UserLanguagelist
     Inherits AspNetMaker9_Travel_System_Centralized
 
     Public UserLanguage_list As cUserLanguage_list
