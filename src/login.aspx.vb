@@ -156,14 +156,6 @@ Partial Public Class login
             End If
         End Sub
 
-        ' A phrase from the language file, or the given text when the file has none (a failure
-        ' message must never come out empty)
-        Public Function PhraseOr(ByVal id As String, ByVal fallback As String) As String
-            Dim s As String = Language.Phrase(id)
-            If ew_Empty(s) Then Return fallback
-            Return s
-        End Function
-
         ' Page main processing: a GET shows the form; a POST signs in or shows why not
         Public Sub Page_Main()
             If Not ew_SameText(System.Web.HttpContext.Current.Request.HttpMethod, "POST") Then Return
@@ -171,16 +163,16 @@ Partial Public Class login
             Dim sPassword As String = ew_Post("password")
             RememberMe = ew_NotEmpty(ew_Post("rememberme"))
             If Username = "" Then
-                FailureMessage = PhraseOr("EnterUid", "Please enter user name")
+                FailureMessage = Language.Phrase("EnterUid")
             ElseIf sPassword = "" Then
-                FailureMessage = PhraseOr("EnterPwd", "Please enter password")
+                FailureMessage = Language.Phrase("EnterPwd")
             ElseIf Security.ValidateUser(Username, sPassword, RememberMe) Then
                 ' Back to the page that sent the visitor here, else to a list page
                 Dim sUrl As String = Security.LastUrl()
                 If ew_Empty(sUrl) Then sUrl = "ClientContactTypelist.aspx"
                 Page_Terminate(sUrl)
             Else
-                FailureMessage = PhraseOr("InvalidUidPwd", "Incorrect user name or password")
+                FailureMessage = Language.Phrase("InvalidUidPwd")
             End If
         End Sub
     End Class
