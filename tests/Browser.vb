@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Net.Http
-
 ''' <summary>A browser on the running site: keeps its cookies and follows redirects itself, so a
 ''' test sees where it ended.</summary>
 Public Class Browser

@@ -1,6 +1,3 @@
-Imports System.Text.RegularExpressions
-Imports Xunit
-
 ''' <summary>The Client add page. Every test that adds a Client is in this class, so they run one
 ''' at a time.</summary>
 Public Class ClientAddTests

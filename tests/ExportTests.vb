@@ -1,6 +1,3 @@
-Imports System.Text.RegularExpressions
-Imports Xunit
-
 ''' <summary>The list pages' exports.</summary>
 Public Class ExportTests
 

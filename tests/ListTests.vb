@@ -1,6 +1,3 @@
-Imports System.Text.RegularExpressions
-Imports Xunit
-
 ''' <summary>The three list pages, on the rows of tests/sql/data.sql.</summary>
 Public Class ListTests
 

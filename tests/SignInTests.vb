@@ -1,6 +1,3 @@
-Imports System.Net
-Imports Xunit
-
 ''' <summary>The sign-in page and the security every page runs first.</summary>
 Public Class SignInTests
 

@@ -1,8 +1,3 @@
-Imports System.Collections
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' Packs the page markup chunks (src/markup/PageName.OFFSET.html) into one Win32 resource file
 ''' holding resource 101, which the pages read with ReadStringResource and write with

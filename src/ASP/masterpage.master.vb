@@ -1,5 +1,3 @@
-Imports System.Web.UI
-
 Namespace ASP
 
     ''' <summary>

@@ -7,14 +7,6 @@
 ' Start: dotnet run --project stubs/SqlServer -- --port 14330 --db data.db --schema site/App_Data/schema.sql [more.sql ...]
 ' The schema runs only when the database file is new; the further .sql files run at every start
 ' (scripts may separate batches with GO lines). Then it prints "listening on 127.0.0.1:<port>".
-Imports System.Globalization
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Text
-Imports System.Text.RegularExpressions
-Imports System.Threading
-Imports Microsoft.Data.Sqlite
 
 Module Program
     Public DbPath As String
