@@ -92,13 +92,6 @@ Partial Public Class login
             End If
         End Sub
 
-        ' ASP.NET page object
-        Public ReadOnly Property AspNetPage() As login
-            Get
-                Return CType(m_ParentPage, login)
-            End Get
-        End Property
-
         '
         ' User table variable
         '

@@ -4,7 +4,6 @@
 var ewLanguage = {
 	phrases: {
 		EnterRequiredField: "Please enter required field",
-		IncorrectEmail: "Incorrect email",
 		ExportToEmail: "Email",
 		EmailExportNotAvailable: "Export to e-mail is not available."
 	},

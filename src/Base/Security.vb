@@ -79,13 +79,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return bFound
         End Function
 
-        Public Sub Logout()
-            ew_Session(EW_SESSION_STATUS) = ""
-            ew_Session(EW_SESSION_USER_ID) = Nothing
-            ew_Session(EW_SESSION_PARENT_USER_ID) = Nothing
-            ew_Session(EW_SESSION_USER_LEVEL) = Nothing
-        End Sub
-
         ' Remember the page asked for, to return to it after signing in
         Public Sub SaveLastUrl()
             ew_Session(EW_SESSION_LAST_URL) = ew_CurrentUrl()

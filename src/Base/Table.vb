@@ -312,15 +312,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Property
 
         Friend Function FieldPhrase(ByVal fldName As String, ByVal id As String) As String
-            If Language Is Nothing Then Return ""
-            Return Convert.ToString(Language.FieldPhrase(m_TableVar, fldName, id))
+            Return Language.FieldPhrase(m_TableVar, fldName, id)
         End Function
 
         ' Caption from the language file (the table name when it has none)
         Public ReadOnly Property TableCaption() As String
             Get
-                Dim s As String = ""
-                If Language IsNot Nothing Then s = Convert.ToString(Language.TablePhrase(m_TableVar, "TblCaption"))
+                Dim s As String = Language.TablePhrase(m_TableVar, "TblCaption")
                 If s = "" Then s = m_TableVar
                 Return s
             End Get
