@@ -47,6 +47,8 @@ Public Class ListTests
             Assert.Contains("Records&nbsp;41&nbsp;to&nbsp;45&nbsp;of&nbsp;45", html) ' past the end: last page
             Assert.Contains("aspximages/nextdisab.gif", html)
             Assert.Equal(5, FirstCells(html, "Type ").Count)
+            html = b.Get("/admin/ClientContactTypelist.aspx?pageno=99999999999")
+            Assert.Contains("Records&nbsp;1&nbsp;to&nbsp;20&nbsp;of&nbsp;45", html) ' past the Integer range: first page
             html = b.Get("/admin/ClientContactTypelist.aspx?RecPerPage=50")
             Assert.Contains("Records&nbsp;1&nbsp;to&nbsp;45&nbsp;of&nbsp;45", html)
             Assert.Contains("<option value=""50"" selected=""selected"">", html)
@@ -71,6 +73,8 @@ Public Class ListTests
             html = b.Get("/admin/ClientContactTypelist.aspx?cmd=resetsort")
             Assert.Equal("Type 45", FirstCells(html, "Type ")(0))
             Assert.DoesNotContain("aspximages/sort", html)
+            html = b.Get("/admin/ClientContactTypelist.aspx?order=TypeName") ' no ordertype: ascending
+            Assert.Equal("Type 01", FirstCells(html, "Type ")(0))
         End Using
     End Sub
 

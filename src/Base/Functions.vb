@@ -3,12 +3,12 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
     ' Query string value, "" when absent
     Public Shared Function ew_Get(ByVal name As String) As String
-        Return Convert.ToString(HttpContext.Current.Request.QueryString(name))
+        Return If(HttpContext.Current.Request.QueryString(name), "")
     End Function
 
     ' Posted form value, "" when absent
     Public Shared Function ew_Post(ByVal name As String) As String
-        Return Convert.ToString(HttpContext.Current.Request.Form(name))
+        Return If(HttpContext.Current.Request.Form(name), "")
     End Function
 
     ' Session value by name
@@ -72,10 +72,12 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Return String.Equals(Convert.ToString(v1).Trim(), Convert.ToString(v2).Trim())
     End Function
 
-    ' Integer value, 0 when the value is not a number
+    ' Integer value, 0 when the value is not a number or is outside the Integer range
     Public Shared Function ew_ConvertToInt(ByVal value As Object) As Integer
         If value Is Nothing OrElse IsDBNull(value) OrElse Not IsNumeric(value) Then Return 0
-        Return Convert.ToInt32(Fix(Convert.ToDouble(value)))
+        Dim d As Double = Fix(Convert.ToDouble(value))
+        If Not (d >= Integer.MinValue AndAlso d <= Integer.MaxValue) Then Return 0
+        Return Convert.ToInt32(d)
     End Function
 
     ' Boolean value: True, non-zero numbers, "true", "y", "yes" and "on"
