@@ -77,6 +77,10 @@ Public Class ClientAddTests
             Assert.Equal("Clientlist.aspx", b.PageName)
             html = b.Get("/admin/UserLanguagelist.aspx")
             Assert.Contains("No records found", html)
+            Submit(b, "After A Missing Copy", "copy@example.com") ' the missing row's key is still kept
+            html = b.Get("/admin/ClientContactTypelist.aspx")
+            Assert.Contains("Add succeeded", html)
+            Assert.True(FindClient(b, "After A Missing Copy") > 1)
         End Using
     End Sub
 End Class

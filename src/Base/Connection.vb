@@ -57,10 +57,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return NewCommand(Conn, Sql, Params).ExecuteNonQuery()
         End Function
 
-        ' The current row of a reader by column name; empty for no reader
+        ' The current row of a reader by column name; empty for no reader or a reader without rows
         Public Function GetRow(ByVal dr As SqlDataReader) As OrderedDictionary
             Dim row As New OrderedDictionary()
-            If dr Is Nothing Then Return row
+            If dr Is Nothing OrElse Not dr.HasRows Then Return row
             For i As Integer = 0 To dr.FieldCount - 1
                 Dim name As String = dr.GetName(i)
                 If row.Contains(name) Then name &= "_" & i
