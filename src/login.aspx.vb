@@ -44,13 +44,10 @@ Partial Public Class login
         Private m_Terminated As Boolean = False
 
         ' Message
-        Public Property Message() As String
+        Public ReadOnly Property Message() As String
             Get
                 Return ew_Session("Travel_System_Centralized_Message")
             End Get
-            Set(ByVal v As String)
-                ew_AddMessage(ew_Session("Travel_System_Centralized_Message"), v)
-            End Set
         End Property
 
         ' Failure message
@@ -64,13 +61,10 @@ Partial Public Class login
         End Property
 
         ' Success message
-        Public Property SuccessMessage() As String
+        Public ReadOnly Property SuccessMessage() As String
             Get
                 Return ew_Session("Travel_System_Centralized_Success_Message")
             End Get
-            Set(ByVal v As String)
-                ew_AddMessage(ew_Session("Travel_System_Centralized_Success_Message"), v)
-            End Set
         End Property
 
         ' Show message (each message shows once, then it is cleared)
@@ -93,18 +87,6 @@ Partial Public Class login
         End Sub
 
         '
-        ' User table variable
-        '
-        Public Property Users() As cUsers
-            Get
-                Return Me.ParentPage.Users
-            End Get
-            Set(ByVal v As cUsers)
-                Me.ParentPage.Users = v
-            End Set
-        End Property
-
-        '
         ' Constructor
         '
         Public Sub New(ByRef APage As AspNetMaker9_Travel_System_Centralized)
@@ -117,11 +99,6 @@ Partial Public Class login
             ' Initialize language object
             If Me.Language Is Nothing Then
                 Me.Language = New cLanguage(Me)
-            End If
-
-            ' Initialize user table object
-            If Users Is Nothing Then
-                Users = New cUsers(Me)
             End If
 
             ' Open connection
@@ -137,12 +114,11 @@ Partial Public Class login
             Page_Terminate("")
         End Sub
 
-        ' Page_Terminate: release the connection and the user table, then go to url if given
+        ' Page_Terminate: release the connection, then go to url if given
         Public Sub Page_Terminate(ByVal url As String)
             If m_Terminated Then Return
             m_Terminated = True
             If Conn IsNot Nothing Then Conn.Dispose()
-            If Users IsNot Nothing Then Users.Dispose()
             If ew_NotEmpty(url) Then
                 System.Web.HttpContext.Current.Response.Clear()
                 System.Web.HttpContext.Current.Response.Redirect(url)
@@ -160,13 +136,25 @@ Partial Public Class login
             ElseIf sPassword = "" Then
                 FailureMessage = Language.Phrase("EnterPwd")
             ElseIf Security.ValidateUser(Username, sPassword, RememberMe) Then
-                ' Back to the page that sent the visitor here, else to a list page
+                ' Back to the page that sent the visitor here, else to the first page the user may open
                 Dim sUrl As String = Security.LastUrl()
-                If ew_Empty(sUrl) Then sUrl = "ClientContactTypelist.aspx"
+                If ew_Empty(sUrl) Then sUrl = DefaultUrl()
                 Page_Terminate(sUrl)
             Else
                 FailureMessage = Language.Phrase("InvalidUidPwd")
             End If
         End Sub
+
+        ' The first list page whose table the user may list, else the Client add page when the
+        ' user may add Clients, else the ClientContactType list
+        Private Function DefaultUrl() As String
+            For Each sTable As String In New String() {"ClientContactType", "UserLanguage", "SiteManagement"}
+                Security.LoadCurrentUserLevel(sTable)
+                If Security.CanList() Then Return sTable & "list.aspx"
+            Next
+            Security.LoadCurrentUserLevel("Client")
+            If Security.CanAdd() Then Return "Clientadd.aspx"
+            Return "ClientContactTypelist.aspx"
+        End Function
     End Class
 End Class

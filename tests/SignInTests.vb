@@ -50,6 +50,17 @@ Public Class SignInTests
     End Sub
 
     <Fact>
+    Public Sub SigningInWithNoPageToReturnToLandsOnTheFirstPageTheLevelMayUse()
+        For Each landing As String() In {New String() {"admin", "admin", "ClientContactTypelist.aspx"},
+                                         New String() {"langlister", "pw4", "UserLanguagelist.aspx"},
+                                         New String() {"adder", "pw2", "Clientadd.aspx"}}
+            Using b As Browser = Browser.SignedIn(landing(0), landing(1))
+                Assert.Equal(landing(2), b.PageName)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
     Public Sub RememberMeSignsANewSessionIn()
         Dim remembered As Cookie
         Using b As New Browser()
