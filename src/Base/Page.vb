@@ -130,12 +130,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
         End Property
 
-        Public ReadOnly Property PageID() As String
-            Get
-                Return m_PageID
-            End Get
-        End Property
-
         Public ReadOnly Property PageObjName() As String
             Get
                 Return m_PageObjName

@@ -184,12 +184,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
         End Property
 
-        Public ReadOnly Property LinkAttributes() As String
-            Get
-                Return JoinAttributes(LinkAttrs, LinkCustomAttributes)
-            End Get
-        End Property
-
         Private Shared Function JoinAttributes(ByVal attrs As cAttributes, ByVal custom As String) As String
             Dim s As String = attrs.ToString()
             If Convert.ToString(custom).Trim() <> "" Then s &= " " & custom.Trim()

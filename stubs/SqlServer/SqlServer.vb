@@ -121,8 +121,6 @@ Module Program
         If v Is Nothing Then Return DBNull.Value
         If TypeOf v Is Boolean Then Return If(CBool(v), 1L, 0L)
         If TypeOf v Is DateTime Then Return CDate(v).ToString("yyyy-MM-dd HH:mm:ss.fff", Inv)
-        If TypeOf v Is Decimal OrElse TypeOf v Is Single Then Return Convert.ToDouble(v)
-        If TypeOf v Is Guid Then Return v.ToString()
         Return v
     End Function
 
@@ -131,20 +129,16 @@ Module Program
     Function KindOf(decl As String, name As String, rows As List(Of Object()), k As Integer) As String
         If decl <> "INTEGER" AndAlso decl <> "REAL" AndAlso decl <> "TEXT" AndAlso decl <> "BLOB" AndAlso decl <> "" Then
             Select Case decl.Trim("["c, "]"c, " "c).ToLowerInvariant()
-                Case "int", "integer", "mediumint" : Return "int"
+                Case "int", "integer" : Return "int"
                 Case "bigint" : Return "bigint"
-                Case "smallint" : Return "smallint"
-                Case "tinyint" : Return "tinyint"
-                Case "bit", "boolean" : Return "bit"
-                Case "float", "real", "double", "decimal", "numeric", "money", "smallmoney" : Return "float"
-                Case "datetime", "datetime2", "smalldatetime", "date" : Return "datetime"
-                Case "ntext", "text" : Return "ntext"
-                Case "blob", "image", "varbinary", "binary" : Return "varbinary"
+                Case "bit" : Return "bit"
+                Case "float" : Return "float"
+                Case "datetime" : Return "datetime"
                 Case Else : Return "nvarchar"
             End Select
         End If
         If name = "last_insert_rowid()" Then Return "numeric" ' @@IDENTITY is numeric(38,0) in SQL Server
-        Dim ranks = {"int", "bigint", "float", "nvarchar"}, rank = -1, blob = False, dates = True
+        Dim ranks = {"int", "bigint", "float", "nvarchar"}, rank = -1, dates = True
         For Each row In rows
             Dim v = row(k), r As Integer
             If TypeOf v Is DBNull Then Continue For
@@ -152,26 +146,23 @@ Module Program
                 r = If(CLng(v) >= Integer.MinValue AndAlso CLng(v) <= Integer.MaxValue, 0, 1)
             ElseIf TypeOf v Is Double Then
                 r = 2
-            ElseIf TypeOf v Is Byte() Then
-                blob = True : r = 0
             Else
                 r = 3
                 dates = dates AndAlso Regex.IsMatch(Convert.ToString(v), "^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d\.\d{3}$")
             End If
             rank = Math.Max(rank, r)
         Next
-        ' Text in the stand-in's own date format (GETDATE(), a DateTime parameter) is a datetime.
+        ' Text in the stand-in's own date format (a DateTime parameter) is a datetime.
         If rank = 3 AndAlso dates Then Return "datetime"
-        If blob Then Return If(rank <= 0, "varbinary", "nvarchar")
         Return If(rank < 0, "nvarchar", ranks(rank))
     End Function
 
     ' Maps the T-SQL forms the site and its scripts use to SQLite. String literals and comments are
     ' left alone; N'..' loses its N.
     Function Translate(tsql As String) As String
-        Dim sb As New StringBuilder, code As New StringBuilder, top = -1, i = 0
+        Dim sb As New StringBuilder, code As New StringBuilder, i = 0
         Dim flush = Sub()
-                        sb.Append(MapCode(code.ToString(), top))
+                        sb.Append(MapCode(code.ToString()))
                         code.Clear()
                     End Sub
         While i < tsql.Length
@@ -212,32 +203,17 @@ Module Program
             End If
         End While
         flush()
-        Dim result = sb.ToString()
-        If top >= 0 Then result = result.TrimEnd().TrimEnd(";"c) & " LIMIT " & top
-        Return result
+        Return sb.ToString()
     End Function
 
-    Function MapCode(s As String, ByRef top As Integer) As String
+    Function MapCode(s As String) As String
         Const I = RegexOptions.IgnoreCase
         s = Regex.Replace(s, "\[dbo\]\s*\.\s*|\bdbo\s*\.\s*", "", I)
         s = Regex.Replace(s, "@@IDENTITY\b|\bSCOPE_IDENTITY\s*\(\s*\)", "last_insert_rowid()", I)
-        s = Regex.Replace(s, "\bGETDATE\s*\(\s*\)", "strftime('%Y-%m-%d %H:%M:%f','now','localtime')", I)
-        s = Regex.Replace(s, "\bISNULL\s*\(", "IFNULL(", I)
-        s = Regex.Replace(s, "\bLEN\s*\(", "LENGTH(", I)
-        s = Regex.Replace(s, "\bWITH\s*\(\s*NOLOCK\s*\)", "", I)
-        s = Regex.Replace(s, "\b(?:TEXTIMAGE_)?ON\s+\[PRIMARY\]", "", I)
-        s = Regex.Replace(s, "\bSET\s+(?:NOCOUNT|IDENTITY_INSERT|ANSI_\w+|QUOTED_IDENTIFIER|DATEFORMAT|XACT_ABORT|ARITHABORT|CONCAT_NULL_YIELDS_NULL|TEXTSIZE|LANGUAGE|DATEFIRST|LOCK_TIMEOUT|IMPLICIT_TRANSACTIONS|NUMERIC_ROUNDABORT|TRANSACTION\s+ISOLATION\s+LEVEL)\b(?!\s*=)[^;\r\n]*;?", "", I)
         ' INT IDENTITY(1,1) keys become SQLite autoincrement keys (the type must be spelled "integer").
         s = Regex.Replace(s, "\[?(?:big)?int\]?\s+IDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)(?:\s+NOT\s+NULL)?(?:\s+PRIMARY\s+KEY)?(?:\s+(?:NON)?CLUSTERED)?", "integer PRIMARY KEY AUTOINCREMENT", I)
-        s = Regex.Replace(s, "\b(n?)varchar\s*\(\s*max\s*\)", "$1text", I)
-        s = Regex.Replace(s, "\bvarbinary\s*\(\s*max\s*\)", "image", I)
         ' Text columns compare case-insensitively, as under SQL Server's default collation.
         s = Regex.Replace(s, "(?<=[(,]\s*(?:\[[^\]]+\]|\w+)\s+)\[?(?:n?varchar|n?char|n?text)\]?(?:\s*\(\s*\d+\s*\))?", "$0 COLLATE NOCASE", I)
-        Dim m = Regex.Match(s, "(?<=\bSELECT\s+(?:DISTINCT\s+)?)TOP\s*\(?\s*(\d+)\s*\)?\s", I)
-        If m.Success Then
-            top = Integer.Parse(m.Groups(1).Value)
-            s = s.Remove(m.Index, m.Length)
-        End If
         Return s
     End Function
 
@@ -272,12 +248,6 @@ Module Program
             Write(CByte(&HAA)) : Write(CUShort(4 + 1 + 1 + 2 + 2 * message.Length + 1 + 2 * server.Length + 1 + 4))
             Write(number) : Write(CByte(1)) : Write(CByte(16)) : USVarChar(message) : BVarChar(server) : BVarChar("") : Write(1)
         End Sub
-        Sub Plp(bytes As Byte())
-            Write(CULng(bytes.Length))
-            If bytes.Length > 0 Then Write(bytes.Length) : Write(bytes)
-            Write(0)
-        End Sub
-
         Sub ColMetadata(rs As ResultSet)
             Write(CByte(&H81)) : Write(CUShort(rs.Names.Length))
             For k = 0 To rs.Names.Length - 1
@@ -285,15 +255,11 @@ Module Program
                 Select Case rs.Kinds(k)
                     Case "int" : Write(New Byte() {&H26, 4})
                     Case "bigint" : Write(New Byte() {&H26, 8})
-                    Case "smallint" : Write(New Byte() {&H26, 2})
-                    Case "tinyint" : Write(New Byte() {&H26, 1})
                     Case "bit" : Write(New Byte() {&H68, 1})
                     Case "float" : Write(New Byte() {&H6D, 8})
                     Case "datetime" : Write(New Byte() {&H6F, 8})
                     Case "numeric" : Write(New Byte() {&H6C, 17, 38, 0})
                     Case "nvarchar" : Write(CByte(&HE7)) : Write(CUShort(8000)) : Write(Collation)
-                    Case "ntext" : Write(CByte(&HE7)) : Write(&HFFFFUS) : Write(Collation) ' nvarchar(max)
-                    Case "varbinary" : Write(CByte(&HA5)) : Write(&HFFFFUS) ' varbinary(max)
                 End Select
                 Dim name = rs.Names(k)
                 BVarChar(If(name.Length > 128, name.Substring(0, 128), name))
@@ -305,18 +271,12 @@ Module Program
             For k = 0 To row.Length - 1
                 Dim v = row(k), kind = rs.Kinds(k)
                 If TypeOf v Is DBNull Then
-                    Select Case kind
-                        Case "nvarchar" : Write(&HFFFFUS)
-                        Case "ntext", "varbinary" : Write(&HFFFFFFFFFFFFFFFFUL)
-                        Case Else : Write(CByte(0))
-                    End Select
+                    If kind = "nvarchar" Then Write(&HFFFFUS) Else Write(CByte(0))
                     Continue For
                 End If
                 Select Case kind
                     Case "int" : Write(CByte(4)) : Write(Convert.ToInt32(v, Inv))
                     Case "bigint" : Write(CByte(8)) : Write(Convert.ToInt64(v, Inv))
-                    Case "smallint" : Write(CByte(2)) : Write(Convert.ToInt16(v, Inv))
-                    Case "tinyint" : Write(CByte(1)) : Write(Convert.ToByte(v, Inv))
                     Case "bit" : Write(CByte(1)) : Write(CByte(If(ToBool(v), 1, 0)))
                     Case "float" : Write(CByte(8)) : Write(Convert.ToDouble(v, Inv))
                     Case "datetime"
@@ -331,8 +291,6 @@ Module Program
                     Case "nvarchar"
                         Dim b = Encoding.Unicode.GetBytes(ToText(v))
                         Write(CUShort(Math.Min(b.Length, 65534))) : Write(b, 0, Math.Min(b.Length, 65534))
-                    Case "ntext" : Plp(Encoding.Unicode.GetBytes(ToText(v)))
-                    Case "varbinary" : Plp(If(TypeOf v Is Byte(), CType(v, Byte()), Encoding.UTF8.GetBytes(ToText(v))))
                 End Select
             Next
         End Sub
@@ -348,7 +306,6 @@ Module Program
 
     Function ToText(v As Object) As String
         If TypeOf v Is Double Then Return CDbl(v).ToString("R", Inv)
-        If TypeOf v Is Byte() Then Return Convert.ToHexString(CType(v, Byte()))
         Return Convert.ToString(v, Inv)
     End Function
 
@@ -499,19 +456,10 @@ Module Program
                 End If
             Catch ex As Exception
                 w = New TokenWriter
-                w.ErrorToken(ErrorNumber(ex.Message), ex.Message)
+                w.ErrorToken(50000, ex.Message)
                 w.Done(If(inProc, CByte(&HFE), CByte(&HFD)), 2, 0, 0)
             End Try
             Return w.ToArray()
-        End Function
-
-        Shared Function ErrorNumber(message As String) As Integer
-            If message.Contains("no such table") Then Return 208
-            If message.Contains("no such column") Then Return 207
-            If message.Contains("syntax error") Then Return 102
-            If message.Contains("UNIQUE constraint") Then Return 2627
-            If message.Contains("NOT NULL constraint") Then Return 515
-            Return 50000
         End Function
 
         Function Rpc(msg As Byte()) As Byte()
@@ -559,92 +507,33 @@ Module Program
         Shared Function ReadValue(r As BinaryReader) As Object
             Dim t = r.ReadByte()
             Select Case t
-                Case &H30 : Return r.ReadByte()           ' tinyint
-                Case &H34 : Return r.ReadInt16()          ' smallint
                 Case &H38 : Return r.ReadInt32()          ' int
                 Case &H7F : Return r.ReadInt64()          ' bigint
                 Case &H32 : Return r.ReadByte() <> 0      ' bit
                 Case &H3E : Return r.ReadDouble()         ' float
-                Case &H3B : Return CDbl(r.ReadSingle())   ' real
                 Case &H3D : Return SqlDateTime(r.ReadInt32(), r.ReadInt32())
-                Case &H26, &H68, &H6D, &H6F, &H6E, &H24 ' INTN, BITN, FLTN, DATETIMN, MONEYN, GUID
+                Case &H26, &H68, &H6D, &H6F ' INTN, BITN, FLTN, DATETIMN
                     r.ReadByte()
                     Dim len = r.ReadByte()
                     If len = 0 Then Return DBNull.Value
                     Select Case t
-                        Case &H26
-                            Select Case len
-                                Case 1 : Return r.ReadByte()
-                                Case 2 : Return r.ReadInt16()
-                                Case 4 : Return r.ReadInt32()
-                                Case Else : Return r.ReadInt64()
-                            End Select
+                        Case &H26 : Return If(len = 4, CObj(r.ReadInt32()), r.ReadInt64())
                         Case &H68 : Return r.ReadByte() <> 0
-                        Case &H6D : Return If(len = 4, CDbl(r.ReadSingle()), r.ReadDouble())
-                        Case &H6F
+                        Case &H6D : Return r.ReadDouble()
+                        Case Else
                             If len = 4 Then Return New DateTime(1900, 1, 1).AddDays(r.ReadUInt16()).AddMinutes(r.ReadUInt16())
                             Return SqlDateTime(r.ReadInt32(), r.ReadInt32())
-                        Case &H6E
-                            If len = 4 Then Return r.ReadInt32() / 10000D
-                            Dim hi = r.ReadInt32(), lo = r.ReadUInt32()
-                            Return ((CLng(hi) << 32) Or lo) / 10000D
-                        Case Else : Return New Guid(r.ReadBytes(16))
                     End Select
-                Case &H6A, &H6C ' decimal, numeric
-                    r.ReadByte() : r.ReadByte()
-                    Dim scale = r.ReadByte(), len = r.ReadByte()
-                    If len = 0 Then Return DBNull.Value
-                    Dim positive = r.ReadByte() = 1
-                    Dim mag = New Numerics.BigInteger(r.ReadBytes(len - 1).Concat(New Byte() {0}).ToArray())
-                    Dim d = CDec(mag) / CDec(Math.Pow(10, scale))
-                    Return If(positive, d, -d)
-                Case &H28, &H2A ' date, datetime2
-                    Dim scale = If(t = &H2A, r.ReadByte(), CByte(0))
-                    Dim len = r.ReadByte()
-                    If len = 0 Then Return DBNull.Value
-                    Dim timeBytes = r.ReadBytes(len - 3).Concat(New Byte(7 - (len - 3)) {}).ToArray()
-                    Dim dateBytes = r.ReadBytes(3)
-                    Dim days = dateBytes(0) Or (dateBytes(1) << 8) Or (dateBytes(2) << 16)
-                    Dim ticks = BitConverter.ToInt64(timeBytes, 0) * CLng(Math.Pow(10, 7 - scale))
-                    Return New DateTime(1, 1, 1).AddDays(days).AddTicks(ticks)
-                Case &HE7, &HA7, &HEF, &HAF, &HA5, &HAD ' nvarchar, varchar, nchar, char, varbinary, binary
-                    Dim maxLen = r.ReadUInt16()
-                    If t <> &HA5 AndAlso t <> &HAD Then r.ReadBytes(5) ' collation
-                    Dim bytes As Byte()
-                    If maxLen = &HFFFF Then
-                        bytes = ReadPlp(r)
-                    Else
-                        Dim len = r.ReadUInt16()
-                        bytes = If(len = &HFFFF, Nothing, r.ReadBytes(len))
-                    End If
-                    Return Decode(t, bytes)
-                Case &H63, &H23, &H22 ' ntext, text, image
-                    r.ReadInt32()
-                    If t <> &H22 Then r.ReadBytes(5)
-                    Dim len = r.ReadInt32()
-                    Return Decode(t, If(len < 0, Nothing, r.ReadBytes(len)))
+                Case &HE7, &HA7, &HEF, &HAF ' nvarchar, varchar, nchar, char
+                    r.ReadUInt16() : r.ReadBytes(5) ' max length, collation
+                    Dim len = r.ReadUInt16()
+                    If len = &HFFFF Then Return DBNull.Value
+                    Dim bytes = r.ReadBytes(len)
+                    If t = &HA7 OrElse t = &HAF Then Return Encoding.Latin1.GetString(bytes)
+                    Return Encoding.Unicode.GetString(bytes)
                 Case Else
                     Throw New NotSupportedException("parameter type 0x" & t.ToString("X2"))
             End Select
-        End Function
-
-        Shared Function Decode(t As Byte, bytes As Byte()) As Object
-            If bytes Is Nothing Then Return DBNull.Value
-            Select Case t
-                Case &HE7, &HEF, &H63 : Return Encoding.Unicode.GetString(bytes)
-                Case &HA7, &HAF, &H23 : Return Encoding.Latin1.GetString(bytes)
-                Case Else : Return bytes
-            End Select
-        End Function
-
-        Shared Function ReadPlp(r As BinaryReader) As Byte()
-            If r.ReadUInt64() = &HFFFFFFFFFFFFFFFFUL Then Return Nothing
-            Dim ms As New MemoryStream
-            Do
-                Dim n = r.ReadInt32()
-                If n = 0 Then Return ms.ToArray()
-                ms.Write(r.ReadBytes(n), 0, n)
-            Loop
         End Function
 
         Shared Function SqlDateTime(days As Integer, ticks As Integer) As DateTime
