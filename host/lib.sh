@@ -33,7 +33,9 @@ set_sql_port() {
   sed -i -E "s/(Data Source=127\.0\.0\.1,)[0-9]+/\1$SQL_PORT/" "$SITE/web.config"
 }
 
-pid_alive() { [ -f "$1" ] && kill -0 "$(cat "$1")" 2>/dev/null; }
+# A pid file counts only while its pid is still one of these servers, not a process that took
+# over the number after a restart.
+pid_alive() { [ -f "$1" ] && kill -0 "$(cat "$1")" 2>/dev/null && grep -qaE 'nginx|mono|SqlServer' "/proc/$(cat "$1")/cmdline"; }
 
 port_open() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 

@@ -634,7 +634,7 @@ Partial Public Class ClientContactTypelist
                     Dim nPageNo As Integer = ew_ConvertToInt(ew_Get("pageno"))
                     ' Turns a page number into its first record. For example, DisplayRecs 20 and
                     ' pageno 3 give (3 - 1) * 20 + 1 = 41.
-                    StartRec = (nPageNo - 1) * DisplayRecs + 1
+                    StartRec = Math.Max(Math.Min((nPageNo - 1L) * DisplayRecs + 1, Integer.MaxValue), 0)
                     If StartRec <= 0 Then
                         StartRec = 1
                     ElseIf StartRec >= ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 Then

@@ -524,7 +524,7 @@ Partial Public Class SiteManagementlist
 
                     ' Check for a PageNo parameter
                     Dim nPageNo As Integer = ew_ConvertToInt(ew_Get("pageno"))
-                    StartRec = (nPageNo - 1) * DisplayRecs + 1
+                    StartRec = Math.Max(Math.Min((nPageNo - 1L) * DisplayRecs + 1, Integer.MaxValue), 0)
                     If StartRec <= 0 Then
                         StartRec = 1
                     ElseIf StartRec >= ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 Then

@@ -581,7 +581,7 @@ Partial Public Class UserLanguagelist
                     ' Page number to first record. With DisplayRecs = 20, pageno = 3 gives (3 - 1)
                     ' * 20 + 1 = 41. Page 0 or a negative page gives 1 or less, which the next
                     ' branch raises to 1.
-                    StartRec = (nPageNo - 1) * DisplayRecs + 1
+                    StartRec = Math.Max(Math.Min((nPageNo - 1L) * DisplayRecs + 1, Integer.MaxValue), 0)
                     If StartRec <= 0 Then
                         StartRec = 1
                     ElseIf StartRec >= ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 Then

@@ -47,6 +47,8 @@ Public Class ListTests
             Assert.Contains("Records&nbsp;41&nbsp;to&nbsp;45&nbsp;of&nbsp;45", html) ' past the end: last page
             Assert.Contains("aspximages/nextdisab.gif", html)
             Assert.Equal(5, FirstCells(html, "Type ").Count)
+            html = b.Get("/admin/ClientContactTypelist.aspx?pageno=999999999")
+            Assert.Contains("Records&nbsp;41&nbsp;to&nbsp;45&nbsp;of&nbsp;45", html) ' far past the end: last page
             html = b.Get("/admin/ClientContactTypelist.aspx?pageno=99999999999")
             Assert.Contains("Records&nbsp;1&nbsp;to&nbsp;20&nbsp;of&nbsp;45", html) ' past the Integer range: first page
             html = b.Get("/admin/ClientContactTypelist.aspx?RecPerPage=50")
