@@ -328,7 +328,7 @@ Partial Public Class Clientadd
 
             ' Process form if post back
             If ew_NotEmpty(ObjForm.GetValue("a_add")) Then
-                Client.CurrentAction = CType(ObjForm.GetValue("a_add"), String) ' Get form action
+                Client.CurrentAction = ObjForm.GetValue("a_add") ' Get form action
                 ' Any key stored by the earlier GET is read back here through GetKey, so a copied
                 ' record is loaded before LoadFormValues reads the posted fields.
                 CopyRecord = LoadOldRecord() ' Load old recordset
@@ -380,7 +380,7 @@ Partial Public Class Clientadd
                     ' passed to Row_Inserting and Row_Inserted as RsOld.
                     If AddRow(Me.Conn.GetRow(OldRecordset)) Then ' Add success
                         SuccessMessage = Language.Phrase("AddSuccess") ' Set up success message
-                        Dim sReturnUrl As String = CType(Client.ReturnUrl, String)
+                        Dim sReturnUrl As String = Client.ReturnUrl
                         ' When the caller was the view page, the stored return URL is replaced by
                         ' ViewUrl so the view page opens on the record just added.
                         If ew_GetPageName(sReturnUrl) = "Clientview.aspx" Then
@@ -406,7 +406,7 @@ Partial Public Class Clientadd
         ' Get upload files
         Public Sub GetUploadFiles()
             ' Get upload data
-            Dim OriginalIndex As Integer = CType(ObjForm.Index, Integer) ' Save old index
+            Dim OriginalIndex As Integer = ObjForm.Index ' Save old index
             ObjForm.Index = 0
             Dim confirmPage As Boolean = ew_NotEmpty(ObjForm.GetValue("a_confirm"))
             ObjForm.Index = OriginalIndex ' Restore old index
@@ -527,7 +527,7 @@ Partial Public Class Clientadd
                 ' Load row values
                 LoadRowValues(dr)
                 Return True
-            Catch ax As Exception
+            Catch
                 ' Any error while reading is reported the same way as a missing row.
                 Return False
             Finally
@@ -802,7 +802,7 @@ Partial Public Class Clientadd
                     ' value. Exports get an absolute URL.
                     Client.ClientMail.HrefValue = "mailto:" & IIf(ew_NotEmpty(Client.ClientMail.ViewValue), Convert.ToString(Client.ClientMail.ViewValue), Convert.ToString(Client.ClientMail.CurrentValue))
                     Client.ClientMail.LinkAttrs("target") = "_blank"
-                    If Client.Export <> "" Then Client.ClientMail.HrefValue = ew_ConvertFullUrl(Convert.ToString(Client.ClientMail.HrefValue))
+                    If Client.Export <> "" Then Client.ClientMail.HrefValue = ew_ConvertFullUrl(Client.ClientMail.HrefValue)
                 Else
                     Client.ClientMail.HrefValue = ""
                 End If
@@ -916,7 +916,7 @@ Partial Public Class Clientadd
                     ' EditValue here is the HTML-encoded address set above.
                     Client.ClientMail.HrefValue = "mailto:" & IIf(ew_NotEmpty(Client.ClientMail.EditValue), Convert.ToString(Client.ClientMail.EditValue), Convert.ToString(Client.ClientMail.CurrentValue))
                     Client.ClientMail.LinkAttrs("target") = "_blank"
-                    If Client.Export <> "" Then Client.ClientMail.HrefValue = ew_ConvertFullUrl(Convert.ToString(Client.ClientMail.HrefValue))
+                    If Client.Export <> "" Then Client.ClientMail.HrefValue = ew_ConvertFullUrl(Client.ClientMail.HrefValue)
                 Else
                     Client.ClientMail.HrefValue = ""
                 End If
@@ -1008,8 +1008,8 @@ Partial Public Class Clientadd
                 RsNew("UserID_Add") = Client.UserID_Add.DbValue
                 Client.Date_Add.DbValue = ew_CurrentDateTime()
                 RsNew("Date_Add") = Client.Date_Add.DbValue
-            Catch ax As Exception
-                FailureMessage = ax.Message
+            Catch ex As Exception
+                FailureMessage = ex.Message
                 Return False
             End Try
 
@@ -1018,9 +1018,9 @@ Partial Public Class Clientadd
                 Try
                     Client.Insert(RsNew)
                     bInsertRow = True
-                Catch ax As Exception
+                Catch ex As Exception
                     ' A failed insert shows the exception text and leaves ClientID unset.
-                    FailureMessage = ax.Message
+                    FailureMessage = ex.Message
                     bInsertRow = False
                 End Try
             Else

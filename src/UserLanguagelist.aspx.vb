@@ -104,7 +104,7 @@ Partial Public Class UserLanguagelist
         End Property
 
         Public Sub ShowMessage()
-            Dim sHtml As String
+            Dim sFailureMessage As String
             ' Each message is read from session, passed to the Message_Showing hook, written once
             ' and then cleared. It therefore shows on one response only.
             Dim sMessage As String = Message
@@ -119,10 +119,10 @@ Partial Public Class UserLanguagelist
                 ew_Write("<p class=""ewSuccessMessage"">" & sSuccessMessage & "</p>")
                 ew_Session("Travel_System_Centralized_Success_Message") = "" ' Clear message in Session
             End If
-            sHtml = FailureMessage
-            Message_Showing(sHtml, "failure")
-            If ew_NotEmpty(sHtml) Then ' Message in Session, display
-                ew_Write("<p class=""ewErrorMessage"">" & sHtml & "</p>")
+            sFailureMessage = FailureMessage
+            Message_Showing(sFailureMessage, "failure")
+            If ew_NotEmpty(sFailureMessage) Then ' Message in Session, display
+                ew_Write("<p class=""ewErrorMessage"">" & sFailureMessage & "</p>")
                 ew_Session("Travel_System_Centralized_Failure_Message") = "" ' Clear message in Session
             End If
         End Sub
@@ -160,12 +160,12 @@ Partial Public Class UserLanguagelist
             ' table's TableVar. A query-string "t" overrides a posted one. With tokens off, every
             ' request counts.
             If UserLanguage.UseTokenInUrl Then
-                Dim bPostBack As Boolean = False
+                Dim bPageRequest As Boolean = False
                 If Not (Me.ObjForm Is Nothing) Then
-                    bPostBack = (UserLanguage.TableVar = Me.ObjForm.GetValue("t"))
+                    bPageRequest = (UserLanguage.TableVar = Me.ObjForm.GetValue("t"))
                 End If
-                If ew_Get("t") <> "" Then bPostBack = (UserLanguage.TableVar = ew_Get("t"))
-                Return bPostBack
+                If ew_Get("t") <> "" Then bPageRequest = (UserLanguage.TableVar = ew_Get("t"))
+                Return bPageRequest
             Else
                 Return True
             End If
@@ -310,7 +310,7 @@ Partial Public Class UserLanguagelist
             gsExport = UserLanguage.Export ' Get export parameter, used in header
 
             gsExportFile = UserLanguage.TableVar ' Get export file, used in header
-            Dim sTmp As String = IIf(ew_NotEmpty("utf-8"), ";charset=utf-8", "")
+            Dim sContentType As String = IIf(ew_NotEmpty("utf-8"), ";charset=utf-8", "")
 
             ' Get grid add count
             Dim gridaddcnt As Int32 = ew_ConvertToInt(ew_Get("gridaddcnt"))
@@ -615,9 +615,9 @@ Partial Public Class UserLanguagelist
             ' Call Recordset Selecting event
             UserLanguage.Recordset_Selecting(UserLanguage.CurrentFilter)
 
-            ' Set up sorting order
+            ' Load list page SQL
             Dim sSql As String = UserLanguage.ListSQL
-            Dim rswrk As System.Data.SqlClient.SqlDataReader
+            Dim dr As System.Data.SqlClient.SqlDataReader
             ' -1 marks "count unknown" until either the count query or the manual count below sets
             ' it.
             TotalRecs = -1
@@ -627,25 +627,25 @@ Partial Public Class UserLanguagelist
             Catch
                 TotalRecs = -1
             End Try
-            rswrk = Conn.GetDataReader(sSql)
+            dr = Conn.GetDataReader(sSql)
             ' A data reader is forward-only. Counting by reading every row exhausts it, so it is
             ' closed and the query is run again before it is returned. If the count query failed
             ' and there are no rows, TotalRecs stays -1.
             If TotalRecs < 0 Then
-                If (Not rswrk Is Nothing) AndAlso rswrk.HasRows Then
+                If (Not dr Is Nothing) AndAlso dr.HasRows Then
                     TotalRecs = 0
-                    Do While rswrk.Read()
+                    Do While dr.Read()
                         TotalRecs += 1
                     Loop
-                    rswrk.Close()
-                    rswrk = Conn.GetDataReader(sSql)
+                    dr.Close()
+                    dr = Conn.GetDataReader(sSql)
                 End If
             End If
 
             ' Call Recordset Selected event
-            UserLanguage.Recordset_Selected(rswrk)
+            UserLanguage.Recordset_Selected(dr)
 
-            Return rswrk
+            Return dr
         End Function
 
         ' Load row based on key values

@@ -341,14 +341,14 @@ Namespace ASP
                 ' the page are numbered from 1.
                 ClientContactType_list.RenderRow()
                 ClientContactType_list.RowCnt = 0
-                Dim sBookmark As Boolean = False
+                Dim recordsetEof As Boolean = False
                 ' RecCnt counts records across all pages, while RowCnt counts only rows written on
                 ' this page.
                 Do While ClientContactType_list.RecCnt < ClientContactType_list.StopRec
                     ' In gridadd mode nothing is read. Otherwise one row is read per pass, and
                     ' once Read returns False no further reads are tried.
-                    If ClientContactType.CurrentAction <> "gridadd" AndAlso Not sBookmark Then
-                        sBookmark = Not ClientContactType_list.Recordset.Read()
+                    If ClientContactType.CurrentAction <> "gridadd" AndAlso Not recordsetEof Then
+                        recordsetEof = Not ClientContactType_list.Recordset.Read()
                     End If
                     ClientContactType_list.RecCnt += 1
                     ' Records before StartRec are counted but not drawn.

@@ -58,21 +58,21 @@ Public Class Clientadd
         Me.WriteUTF8ResourceString(__w, 8812, 803, True)
         ' Captions go inside a quoted JavaScript string in the validation script, so they are
         ' JavaScript-encoded here but written raw in the table headers below.
-        __w.Write(AspNetMaker9_Travel_System_Centralized.ew_JsEncode2(Client.RegisteredFromApplicationID.FldCaption))
+        __w.Write(ew_JsEncode2(Client.RegisteredFromApplicationID.FldCaption))
         ' Each check returns on the first failing field, so one submit reports at most one error,
         ' in field order: application, name, city, email, user.
         __w.Write(""");" & vbCrLf & vbTab & vbTab & "elm = fobj.elements[""x"" + infix + ""_ClientName""];" & vbCrLf & vbTab & vbTab & "if (elm && !ew_HasValue(elm))" & vbCrLf & vbTab & vbTab & vbTab & "return ew_OnError(this, elm, ewLanguage.Phrase(""EnterRequiredField"") + "" - ")
-        __w.Write(AspNetMaker9_Travel_System_Centralized.ew_JsEncode2(Client.ClientName.FldCaption))
+        __w.Write(ew_JsEncode2(Client.ClientName.FldCaption))
         __w.Write(""");" & vbCrLf & vbTab & vbTab & "elm = fobj.elements[""x"" + infix + ""_ClientCityID""];" & vbCrLf & vbTab & vbTab & "if (elm && !ew_HasValue(elm))" & vbCrLf & vbTab & vbTab & vbTab & "return ew_OnError(this, elm, ewLanguage.Phrase(""EnterRequiredField"") + "" - ")
-        __w.Write(AspNetMaker9_Travel_System_Centralized.ew_JsEncode2(Client.ClientCityID.FldCaption))
+        __w.Write(ew_JsEncode2(Client.ClientCityID.FldCaption))
         __w.Write(""");" & vbCrLf & vbTab & vbTab & "elm = fobj.elements[""x"" + infix + ""_ClientMail""];" & vbCrLf & vbTab & vbTab & "if (elm && !ew_HasValue(elm))" & vbCrLf & vbTab & vbTab & vbTab & "return ew_OnError(this, elm, ewLanguage.Phrase(""EnterRequiredField"") + "" - ")
-        __w.Write(AspNetMaker9_Travel_System_Centralized.ew_JsEncode2(Client.ClientMail.FldCaption))
+        __w.Write(ew_JsEncode2(Client.ClientMail.FldCaption))
         ' The format check comes after the required check, so an empty email gets the
         ' required-field message rather than the format error.
         __w.Write(""");" & vbCrLf & vbTab & vbTab & "elm = fobj.elements[""x"" + infix + ""_ClientMail""];" & vbCrLf & vbTab & vbTab & "if (elm && elm.type != ""hidden"" && !ew_CheckEmail(elm.value)) // skip hidden field" & vbCrLf & vbTab & vbTab & vbTab & "return ew_OnError(this, elm, """)
-        __w.Write(AspNetMaker9_Travel_System_Centralized.ew_JsEncode2(Client.ClientMail.FldErrMsg))
+        __w.Write(ew_JsEncode2(Client.ClientMail.FldErrMsg))
         __w.Write(""");" & vbCrLf & vbTab & vbTab & "elm = fobj.elements[""x"" + infix + ""_UserID""];" & vbCrLf & vbTab & vbTab & "if (elm && !ew_HasValue(elm))" & vbCrLf & vbTab & vbTab & vbTab & "return ew_OnError(this, elm, ewLanguage.Phrase(""EnterRequiredField"") + "" - ")
-        __w.Write(AspNetMaker9_Travel_System_Centralized.ew_JsEncode2(Client.UserID.FldCaption))
+        __w.Write(ew_JsEncode2(Client.UserID.FldCaption))
         Me.WriteUTF8ResourceString(__w, 9615, 1106, True)
         ' This flag turns on the browser checks written above.
         __w.Write(vbCrLf & "Client_add.ValidateRequired = true; // uses JavaScript validation" & vbCrLf)
@@ -80,7 +80,7 @@ Public Class Clientadd
         __w.Write(Language.Phrase("Add"))
         __w.Write("&nbsp;")
         __w.Write(Language.Phrase("TblTypeTABLE"))
-        __w.Write(CType(Client, AspNetMaker9_Travel_System_Centralized.cTable).TableCaption)
+        __w.Write(Client.TableCaption)
         __w.Write("</p>" & vbCrLf & "<p class=""aspnetmaker""><a href=""")
         __w.Write(Client.ReturnUrl)
         __w.Write(""">")
@@ -93,7 +93,7 @@ Public Class Clientadd
         ' guard skips its check.
         If Client.RegisteredFromApplicationID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_RegisteredFromApplicationID""")
-            __w.Write(CType(Client, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(Client.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Client.RegisteredFromApplicationID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -105,7 +105,7 @@ Public Class Clientadd
             emptywrk = True
             ' Options are written only when EditValue is an ArrayList; otherwise the select is
             ' sent with no options.
-            If AspNetMaker9_Travel_System_Centralized.ew_IsArrayList(Client.RegisteredFromApplicationID.EditValue) Then
+            If ew_IsArrayList(Client.RegisteredFromApplicationID.EditValue) Then
                 alwrk = CType(Client.RegisteredFromApplicationID.EditValue, ArrayList)
                 For i As Integer = 0 To alwrk.Count - 1
                     ' Each list item is an OrderedDictionary whose entry 0 is the option value and
@@ -113,7 +113,7 @@ Public Class Clientadd
                     odwrk = CType(alwrk(i), OrderedDictionary)
                     ' Every option whose value matches CurrentValue is marked selected, so a
                     ' posted-back choice stays selected when the form is shown again.
-                    If AspNetMaker9_Travel_System_Centralized.ew_SameStr(odwrk(0), Client.RegisteredFromApplicationID.CurrentValue) Then
+                    If ew_SameStr(odwrk(0), Client.RegisteredFromApplicationID.CurrentValue) Then
                         selwrk = " selected=""selected"""
                         emptywrk = False
                     Else
@@ -121,7 +121,7 @@ Public Class Clientadd
                     End If
                     __w.Write(vbCrLf & "<option value=""")
                     ' The value sits inside a quoted attribute, so it is HTML-encoded.
-                    __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(odwrk(0)))
+                    __w.Write(ew_HtmlEncode(odwrk(0)))
                     __w.Write("""")
                     __w.Write(selwrk)
                     __w.Write(">" & vbCrLf)
@@ -135,7 +135,7 @@ Public Class Clientadd
         End If
         If Client.ClientName.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_ClientName""")
-            __w.Write(CType(Client, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(Client.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Client.ClientName.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -152,7 +152,7 @@ Public Class Clientadd
         End If
         If Client.ClientCityID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_ClientCityID""")
-            __w.Write(CType(Client, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(Client.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Client.ClientCityID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -162,18 +162,18 @@ Public Class Clientadd
             __w.Write(Client.ClientCityID.EditAttributes)
             __w.Write(">" & vbCrLf)
             emptywrk = True
-            If AspNetMaker9_Travel_System_Centralized.ew_IsArrayList(Client.ClientCityID.EditValue) Then
+            If ew_IsArrayList(Client.ClientCityID.EditValue) Then
                 alwrk = CType(Client.ClientCityID.EditValue, ArrayList)
                 For i As Integer = 0 To alwrk.Count - 1
                     odwrk = CType(alwrk(i), OrderedDictionary)
-                    If AspNetMaker9_Travel_System_Centralized.ew_SameStr(odwrk(0), Client.ClientCityID.CurrentValue) Then
+                    If ew_SameStr(odwrk(0), Client.ClientCityID.CurrentValue) Then
                         selwrk = " selected=""selected"""
                         emptywrk = False
                     Else
                         selwrk = ""
                     End If
                     __w.Write(vbCrLf & "<option value=""")
-                    __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(odwrk(0)))
+                    __w.Write(ew_HtmlEncode(odwrk(0)))
                     __w.Write("""")
                     __w.Write(selwrk)
                     __w.Write(">" & vbCrLf)
@@ -187,7 +187,7 @@ Public Class Clientadd
         End If
         If Client.ClientMail.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_ClientMail""")
-            __w.Write(CType(Client, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(Client.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Client.ClientMail.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -204,7 +204,7 @@ Public Class Clientadd
         End If
         If Client.UserID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_UserID""")
-            __w.Write(CType(Client, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(Client.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Client.UserID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -214,18 +214,18 @@ Public Class Clientadd
             __w.Write(Client.UserID.EditAttributes)
             __w.Write(">" & vbCrLf)
             emptywrk = True
-            If AspNetMaker9_Travel_System_Centralized.ew_IsArrayList(Client.UserID.EditValue) Then
+            If ew_IsArrayList(Client.UserID.EditValue) Then
                 alwrk = CType(Client.UserID.EditValue, ArrayList)
                 For i As Integer = 0 To alwrk.Count - 1
                     odwrk = CType(alwrk(i), OrderedDictionary)
-                    If AspNetMaker9_Travel_System_Centralized.ew_SameStr(odwrk(0), Client.UserID.CurrentValue) Then
+                    If ew_SameStr(odwrk(0), Client.UserID.CurrentValue) Then
                         selwrk = " selected=""selected"""
                         emptywrk = False
                     Else
                         selwrk = ""
                     End If
                     __w.Write(vbCrLf & "<option value=""")
-                    __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(odwrk(0)))
+                    __w.Write(ew_HtmlEncode(odwrk(0)))
                     __w.Write("""")
                     __w.Write(selwrk)
                     __w.Write(">" & vbCrLf)
@@ -239,7 +239,7 @@ Public Class Clientadd
         End If
         ' The form's submit button is named btnAction.
         __w.Write(vbCrLf & "</table>" & vbCrLf & "</div>" & vbCrLf & "</td></tr></table>" & vbCrLf & "<p />" & vbCrLf & "<input type=""submit"" name=""btnAction"" id=""btnAction"" value=""")
-        __w.Write(AspNetMaker9_Travel_System_Centralized.ew_BtnCaption(Language.Phrase("AddBtn")))
+        __w.Write(ew_BtnCaption(Language.Phrase("AddBtn")))
         __w.Write(""" />" & vbCrLf & "</form>" & vbCrLf)
         Client_add.ShowPageFooter()
         __w.Write(vbCrLf & "<script language=""JavaScript"" type=""text/javascript"">" & vbCrLf & "<!--" & vbCrLf & "// Write your table-specific startup script here" & vbCrLf & "// document.write(""page loaded"");" & vbCrLf & "//-->" & vbCrLf & "</script>" & vbCrLf)

@@ -31,13 +31,13 @@ Public Class UserLanguagelist
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Sub BuildControlContent(ByVal __ctrl As System.Web.UI.Control)
-        __ctrl.SetRenderMethodDelegate(New System.Web.UI.RenderMethod(AddressOf RenderContent))
+    Private Sub __BuildControlContent(ByVal __ctrl As System.Web.UI.Control)
+        __ctrl.SetRenderMethodDelegate(New System.Web.UI.RenderMethod(AddressOf __RenderContent))
     End Sub
 
-    Private Sub RenderContent(ByVal __w As System.Web.UI.HtmlTextWriter, ByVal parameterContainer As System.Web.UI.Control)
+    Private Sub __RenderContent(ByVal __w As System.Web.UI.HtmlTextWriter, ByVal parameterContainer As System.Web.UI.Control)
         __w.Write(vbCrLf)
-        If AspNetMaker9_Travel_System_Centralized.ew_Empty(UserLanguage.Export) Then
+        If ew_Empty(UserLanguage.Export) Then
             ' Writes a fixed block from the page's UTF-8 string resource by offset and length. The
             ' offsets must match the resource loaded in New.
             Me.WriteUTF8ResourceString(__w, 27894, 551, True)
@@ -49,12 +49,11 @@ Public Class UserLanguagelist
         UserLanguage_list.Recordset = UserLanguage_list.LoadRecordset()
         UserLanguage_list.StartRec = 1
         ' A page size of zero or less means show everything: with 37 records the page size becomes
-        ' 37. This also means none of the 20/50/100 options below matches, so no option is marked
-        ' selected.
+        ' 37.
         If UserLanguage_list.DisplayRecs <= 0 Then UserLanguage_list.DisplayRecs = UserLanguage_list.TotalRecs
         ' The start record is taken from the request only for paged views. An export of all
         ' records keeps StartRec at 1.
-        If Not UserLanguage.ExportAll OrElse Not AspNetMaker9_Travel_System_Centralized.ew_NotEmpty(UserLanguage.Export) Then UserLanguage_list.SetUpStartRec()
+        If Not UserLanguage.ExportAll OrElse Not ew_NotEmpty(UserLanguage.Export) Then UserLanguage_list.SetUpStartRec()
         __w.Write(vbCrLf & "<p class=""aspnetmaker ewTitle"" style=""white-space: nowrap;"">")
         __w.Write(Language.Phrase("TblTypeTABLE"))
         __w.Write(UserLanguage.TableCaption)
@@ -66,7 +65,7 @@ Public Class UserLanguagelist
         __w.Write(vbCrLf & "<br />" & vbCrLf & "<table cellspacing=""0"" class=""ewGrid""><tr><td class=""ewGridContent"">" & vbCrLf)
         ' An empty Export means a normal HTML view. The pager, the add link and the page script
         ' are written only then, and left out of exports.
-        If AspNetMaker9_Travel_System_Centralized.ew_Empty(UserLanguage.Export) Then
+        If ew_Empty(UserLanguage.Export) Then
             __w.Write(vbCrLf & "<div class=""ewGridUpperPanel"">" & vbCrLf)
             ' The pager is hidden while the grid is in add or edit mode, so paging cannot leave
             ' the grid mid-edit.
@@ -74,7 +73,7 @@ Public Class UserLanguagelist
                 __w.Write(vbCrLf & "<form name=""ewpagerform"" id=""ewpagerform"" class=""ewForm"">" & vbCrLf & "<table border=""0"" cellspacing=""0"" cellpadding=""0"" class=""ewPager"">" & vbCrLf & vbTab & "<tr>" & vbCrLf & vbTab & vbTab & "<td>" & vbCrLf)
                 ' The pager is built once from StartRec, DisplayRecs and TotalRecs, so it must
                 ' come after SetUpStartRec. The lower panel reuses this same instance.
-                If UserLanguage_list.Pager Is Nothing Then UserLanguage_list.Pager = New AspNetMaker9_Travel_System_Centralized.cPrevNextPager(UserLanguage_list.StartRec, UserLanguage_list.DisplayRecs, UserLanguage_list.TotalRecs)
+                If UserLanguage_list.Pager Is Nothing Then UserLanguage_list.Pager = New cPrevNextPager(UserLanguage_list.StartRec, UserLanguage_list.DisplayRecs, UserLanguage_list.TotalRecs)
                 If UserLanguage_list.Pager.RecordCount > 0 Then
                     __w.Write(vbCrLf & vbTab & "<table border=""0"" cellspacing=""0"" cellpadding=""0""><tr><td><span class=""aspnetmaker"">")
                     __w.Write(Language.Phrase("Page"))
@@ -266,7 +265,7 @@ Public Class UserLanguagelist
             UserLanguage_list.ListOptions.Render("header", "right")
             __w.Write(vbCrLf & vbTab & "</tr>" & vbCrLf & "</thead>" & vbCrLf & "<tbody><!-- Table body -->" & vbCrLf)
             ' Exporting all records ignores the page window and runs through every record.
-            If UserLanguage.ExportAll AndAlso AspNetMaker9_Travel_System_Centralized.ew_NotEmpty(UserLanguage.Export) Then
+            If UserLanguage.ExportAll AndAlso ew_NotEmpty(UserLanguage.Export) Then
                 UserLanguage_list.StopRec = UserLanguage_list.TotalRecs
             Else
                 ' StopRec is the last record on this page, capped at TotalRecs. Example: StartRec
@@ -308,7 +307,7 @@ Public Class UserLanguagelist
                 If UserLanguage_list.RecCnt >= UserLanguage_list.StartRec Then
                     UserLanguage_list.RowCnt += 1
                     ' KeyCount follows the current row index, converted to an integer.
-                    UserLanguage_list.KeyCount = AspNetMaker9_Travel_System_Centralized.ew_ConvertToInt(UserLanguage_list.RowIndex)
+                    UserLanguage_list.KeyCount = ew_ConvertToInt(UserLanguage_list.RowIndex)
                     UserLanguage.ResetAttrs()
                     ' The row class is reset per row so the previous row's class does not carry
                     ' over.
@@ -321,7 +320,7 @@ Public Class UserLanguagelist
                     UserLanguage.RowType = 1
                     ' Each data row gets mouse-over, mouse-out and click handlers for highlighting
                     ' and selection. These work with the data-row* classes on the table tag.
-                    AspNetMaker9_Travel_System_Centralized.ew_SetAttr(UserLanguage.RowAttrs, New String(,) { _
+                    ew_SetAttr(UserLanguage.RowAttrs, New String(,) { _
                         {"onmouseover", "ew_MouseOver(event, this);"}, _
                         {"onmouseout", "ew_MouseOut(event, this);"}, _
                         {"onclick", "ew_Click(event, this);"}})
@@ -343,9 +342,9 @@ Public Class UserLanguagelist
                         __w.Write("</div>" & vbCrLf & "<a name=""")
                         ' The anchor name joins PageObjName with the page-relative row number, for
                         ' example "..._row_3". It is unique within one page, not across pages.
-                        __w.Write(UserLanguage_list.PageObjName & "_row_" & CStr(UserLanguage_list.RowCnt))
+                        __w.Write(UserLanguage_list.PageObjName & "_row_" & UserLanguage_list.RowCnt)
                         __w.Write(""" id=""")
-                        __w.Write(UserLanguage_list.PageObjName & "_row_" & CStr(UserLanguage_list.RowCnt))
+                        __w.Write(UserLanguage_list.PageObjName & "_row_" & UserLanguage_list.RowCnt)
                         __w.Write("""></a></td>" & vbCrLf & vbTab)
                     End If
                     If UserLanguage.UserID.Visible Then
@@ -373,13 +372,13 @@ Public Class UserLanguagelist
         ' Unlike the upper panel, the lower panel appears only when there are records, so an empty
         ' list shows one message, not two.
         If UserLanguage_list.TotalRecs > 0 Then
-            If AspNetMaker9_Travel_System_Centralized.ew_Empty(UserLanguage.Export) Then
+            If ew_Empty(UserLanguage.Export) Then
                 __w.Write(vbCrLf & "<div class=""ewGridLowerPanel"">" & vbCrLf)
                 If UserLanguage.CurrentAction <> "gridadd" AndAlso UserLanguage.CurrentAction <> "gridedit" Then
                     __w.Write(vbCrLf & "<form name=""ewpagerform"" id=""ewpagerform"" class=""ewForm"">" & vbCrLf & "<table border=""0"" cellspacing=""0"" cellpadding=""0"" class=""ewPager"">" & vbCrLf & vbTab & "<tr>" & vbCrLf & vbTab & vbTab & "<td>" & vbCrLf)
                     ' Normally already created by the upper panel; created here only if that panel
                     ' was not rendered.
-                    If UserLanguage_list.Pager Is Nothing Then UserLanguage_list.Pager = New AspNetMaker9_Travel_System_Centralized.cPrevNextPager(UserLanguage_list.StartRec, UserLanguage_list.DisplayRecs, UserLanguage_list.TotalRecs)
+                    If UserLanguage_list.Pager Is Nothing Then UserLanguage_list.Pager = New cPrevNextPager(UserLanguage_list.StartRec, UserLanguage_list.DisplayRecs, UserLanguage_list.TotalRecs)
                     If UserLanguage_list.Pager.RecordCount > 0 Then
                         __w.Write(vbCrLf & vbTab & "<table border=""0"" cellspacing=""0"" cellpadding=""0""><tr><td><span class=""aspnetmaker"">")
                         __w.Write(Language.Phrase("Page"))
@@ -511,18 +510,18 @@ Public Class UserLanguagelist
         __w.Write(vbCrLf & "</td></tr></table>" & vbCrLf)
         UserLanguage_list.ShowPageFooter()
         ' The startup script is written only in the HTML view.
-        If AspNetMaker9_Travel_System_Centralized.ew_Empty(UserLanguage.Export) Then __w.Write(vbCrLf & "<script language=""JavaScript"" type=""text/javascript"">" & vbCrLf & "<!--" & vbCrLf & "// Write your table-specific startup script here" & vbCrLf & "// document.write(""page loaded"");" & vbCrLf & "//-->" & vbCrLf & "</script>" & vbCrLf)
+        If ew_Empty(UserLanguage.Export) Then __w.Write(vbCrLf & "<script language=""JavaScript"" type=""text/javascript"">" & vbCrLf & "<!--" & vbCrLf & "// Write your table-specific startup script here" & vbCrLf & "// document.write(""page loaded"");" & vbCrLf & "//-->" & vbCrLf & "</script>" & vbCrLf)
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Sub BuildControlTree(ByVal __ctrl As UserLanguagelist)
+    Private Sub __BuildControlTree(ByVal __ctrl As UserLanguagelist)
         ' Code page 65001 is UTF-8, matching the UTF-8 resource blocks written during render.
         __ctrl.CodePage = 65001
         __ctrl.MasterPageFile = "masterpage.master"
         Me.InitializeCulture()
         ' The list body is supplied as the "Content" template of the master page. The render
         ' delegate is attached when that template is instantiated.
-        Me.AddContentTemplate("Content", New System.Web.UI.CompiledTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf BuildControlContent)))
+        Me.AddContentTemplate("Content", New System.Web.UI.CompiledTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf __BuildControlContent)))
         Dim parser As System.Web.UI.IParserAccessor = __ctrl
         parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf))
     End Sub
@@ -533,7 +532,7 @@ Public Class UserLanguagelist
         ' The resource pointer is set before the control tree is built, because render writes
         ' straight from it.
         Me.SetStringResourcePointer(__stringResource, 0)
-        BuildControlTree(Me)
+        __BuildControlTree(Me)
         Me.AddWrappedFileDependencies(__fileDependencies)
     End Sub
 

@@ -32,7 +32,7 @@ Namespace ASP
             __w.Write(vbTab & "<tr>" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader""><label for=""username"">")
             __w.Write(Language.Phrase("Username"))
             __w.Write("</label></td>" & vbCrLf & vbTab & vbTab & "<td><input type=""text"" name=""username"" id=""username"" size=""20"" maxlength=""50"" value=""")
-            __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(LoginPage.Username))
+            __w.Write(ew_HtmlEncode(LoginPage.Username))
             __w.Write(""" /></td>" & vbCrLf & vbTab & "</tr>" & vbCrLf)
             __w.Write(vbTab & "<tr>" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader""><label for=""password"">")
             __w.Write(Language.Phrase("Password"))
@@ -43,7 +43,7 @@ Namespace ASP
             __w.Write(Language.Phrase("RememberMe"))
             __w.Write("</label></td>" & vbCrLf & vbTab & "</tr>" & vbCrLf)
             __w.Write("</table>" & vbCrLf & "</td></tr></table>" & vbCrLf & "<p />" & vbCrLf & "<input type=""submit"" name=""btnLogin"" id=""btnLogin"" value=""")
-            __w.Write(AspNetMaker9_Travel_System_Centralized.ew_BtnCaption(Language.Phrase("Login")))
+            __w.Write(ew_BtnCaption(Language.Phrase("Login")))
             __w.Write(""" />" & vbCrLf & "</form>" & vbCrLf)
             __w.Write("<script type=""text/javascript"">" & vbCrLf & "var f = document.getElementById(""username""); if (f) f.focus();" & vbCrLf & "</script>" & vbCrLf)
         End Sub
