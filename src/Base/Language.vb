@@ -18,21 +18,21 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return node.Attributes("value").Value
         End Function
 
-        ' Ids are plain names, so they go into the path unquoted only after a check
-        Private Shared Function Id(ByVal s As String) As String
+        ' An id as a quoted XPath literal (ids are plain names; a quote mark in one is dropped)
+        Private Shared Function Quoted(ByVal s As String) As String
             Return "'" & Convert.ToString(s).Replace("'", "") & "'"
         End Function
 
         Public Function Phrase(ByVal Id As String) As String
-            Return Lookup("/ew-language/global/phrase[@id=" & cLanguage.Id(Id) & "]")
+            Return Lookup("/ew-language/global/phrase[@id=" & Quoted(Id) & "]")
         End Function
 
         Public Function TablePhrase(ByVal TblVar As String, ByVal Id As String) As String
-            Return Lookup("/ew-language/table[@id=" & cLanguage.Id(TblVar) & "]/phrase[@id=" & cLanguage.Id(Id) & "]")
+            Return Lookup("/ew-language/table[@id=" & Quoted(TblVar) & "]/phrase[@id=" & Quoted(Id) & "]")
         End Function
 
         Public Function FieldPhrase(ByVal TblVar As String, ByVal FldVar As String, ByVal Id As String) As String
-            Return Lookup("/ew-language/table[@id=" & cLanguage.Id(TblVar) & "]/field[@id=" & cLanguage.Id(FldVar) & "]/phrase[@id=" & cLanguage.Id(Id) & "]")
+            Return Lookup("/ew-language/table[@id=" & Quoted(TblVar) & "]/field[@id=" & Quoted(FldVar) & "]/phrase[@id=" & Quoted(Id) & "]")
         End Function
     End Class
 End Class

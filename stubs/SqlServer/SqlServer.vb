@@ -207,13 +207,13 @@ Module Program
     End Function
 
     Function MapCode(s As String) As String
-        Const I = RegexOptions.IgnoreCase
-        s = Regex.Replace(s, "\[dbo\]\s*\.\s*|\bdbo\s*\.\s*", "", I)
-        s = Regex.Replace(s, "@@IDENTITY\b|\bSCOPE_IDENTITY\s*\(\s*\)", "last_insert_rowid()", I)
+        Const ignoreCase = RegexOptions.IgnoreCase
+        s = Regex.Replace(s, "\[dbo\]\s*\.\s*|\bdbo\s*\.\s*", "", ignoreCase)
+        s = Regex.Replace(s, "@@IDENTITY\b|\bSCOPE_IDENTITY\s*\(\s*\)", "last_insert_rowid()", ignoreCase)
         ' INT IDENTITY(1,1) keys become SQLite autoincrement keys (the type must be spelled "integer").
-        s = Regex.Replace(s, "\[?(?:big)?int\]?\s+IDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)(?:\s+NOT\s+NULL)?(?:\s+PRIMARY\s+KEY)?(?:\s+(?:NON)?CLUSTERED)?", "integer PRIMARY KEY AUTOINCREMENT", I)
+        s = Regex.Replace(s, "\[?(?:big)?int\]?\s+IDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)(?:\s+NOT\s+NULL)?(?:\s+PRIMARY\s+KEY)?(?:\s+(?:NON)?CLUSTERED)?", "integer PRIMARY KEY AUTOINCREMENT", ignoreCase)
         ' Text columns compare case-insensitively, as under SQL Server's default collation.
-        s = Regex.Replace(s, "(?<=[(,]\s*(?:\[[^\]]+\]|\w+)\s+)\[?(?:n?varchar|n?char|n?text)\]?(?:\s*\(\s*\d+\s*\))?", "$0 COLLATE NOCASE", I)
+        s = Regex.Replace(s, "(?<=[(,]\s*(?:\[[^\]]+\]|\w+)\s+)\[?(?:n?varchar|n?char|n?text)\]?(?:\s*\(\s*\d+\s*\))?", "$0 COLLATE NOCASE", ignoreCase)
         Return s
     End Function
 
@@ -430,25 +430,25 @@ Module Program
 
         ' Runs a batch; inProc = inside an RPC (DONEINPROC tokens, then RETURNSTATUS and DONEPROC).
         Function Execute(sql As String, params As Dictionary(Of String, Object), inProc As Boolean) As Byte()
-            Dim w As New TokenWriter, tok As Byte = If(inProc, CByte(&HFF), CByte(&HFD))
+            Dim w As New TokenWriter, doneToken As Byte = If(inProc, CByte(&HFF), CByte(&HFD))
             Try
                 Dim changes As Integer
                 Dim sets = RunSql(db, sql, params, changes)
-                Dim lastStatus = -1L
+                Dim lastDoneStatusPos = -1L
                 For Each rs In sets
                     w.ColMetadata(rs)
                     For Each row In rs.Rows
                         w.Row(rs, row)
                     Next
-                    w.Flush() : lastStatus = w.BaseStream.Position + 1
-                    w.Done(tok, &H11, &HC1, rs.Rows.Count) ' MORE | COUNT, SELECT
+                    w.Flush() : lastDoneStatusPos = w.BaseStream.Position + 1
+                    w.Done(doneToken, &H11, &HC1, rs.Rows.Count) ' MORE | COUNT, SELECT
                 Next
                 If changes >= 0 Then
-                    w.Done(tok, If(inProc, &H11, &H10), &HC3, changes)
-                ElseIf Not inProc AndAlso lastStatus >= 0 Then
-                    w.Flush() : w.BaseStream.Position = lastStatus : w.Write(CUShort(&H10)) : w.Flush() : w.BaseStream.Seek(0, SeekOrigin.End)
+                    w.Done(doneToken, If(inProc, &H11, &H10), &HC3, changes)
+                ElseIf Not inProc AndAlso lastDoneStatusPos >= 0 Then
+                    w.Flush() : w.BaseStream.Position = lastDoneStatusPos : w.Write(CUShort(&H10)) : w.Flush() : w.BaseStream.Seek(0, SeekOrigin.End)
                 ElseIf Not inProc Then
-                    w.Done(tok, 0, 0, 0)
+                    w.Done(doneToken, 0, 0, 0)
                 End If
                 If inProc Then
                     w.Write(CByte(&H79)) : w.Write(0) ' RETURNSTATUS 0
